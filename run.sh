@@ -25,10 +25,10 @@ pids=()
 trap 'kill ${pids[@]} 2>/dev/null; wait' EXIT
 mkdir -p $RUN /run/mysqld && chown mysql: /run/mysqld
 [ -d /var/lib/mysql/mysql ] || mariadb-install-db --user=mysql >$RUN/install-db.log
-mariadbd --user=mysql --bind-address=127.0.0.1 --old-mode=NO_NULL_COLLATION_IDS >$RUN/mariadb.log 2>&1 & pids+=($!)
+mariadbd --user=mysql --bind-address=127.0.0.1 --skip-name-resolve --old-mode=NO_NULL_COLLATION_IDS >$RUN/mariadb.log 2>&1 & pids+=($!)
 wait_for mariadb-admin ping
 mariadb -e "CREATE DATABASE IF NOT EXISTS pos CHARACTER SET utf8mb4;
-    CREATE USER IF NOT EXISTS 'pos'@'%' IDENTIFIED BY 'pos'; GRANT ALL ON pos.* TO 'pos'@'%';"
+    CREATE USER IF NOT EXISTS 'pos'@'127.0.0.1' IDENTIFIED BY 'pos'; GRANT ALL ON pos.* TO 'pos'@'127.0.0.1';"
 mariadb pos <db/schema.sql
 
 dotnet build src/App.vbproj -nologo -v q
