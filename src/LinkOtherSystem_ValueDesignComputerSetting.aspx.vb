@@ -19,7 +19,7 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
     Dim FormatObject As New FormatClass
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If (User.Identity.IsAuthenticated <= 0 And Session("LinkToValueDesignSetting")) Or System.Configuration.ConfigurationManager.AppSettings("ForTestData") = "1" Then
+        If (User.Identity.IsAuthenticated And Session("LinkToValueDesignSetting")) Or System.Configuration.ConfigurationManager.AppSettings("ForTestData") = "1" Then
             Try
                 objCnn = dbUtil.EstablishConnection
                 Call SetLangaugeDataTable()
@@ -36,6 +36,7 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
                 End If
 
             Catch ex As Exception
+                dvErrorMsg.InnerHtml = Server.HtmlEncode(ex.ToString)
             End Try
         End If
     End Sub
