@@ -107,8 +107,8 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
 
     Private Sub LoadShopValueDesignTerminalID(ByVal shopID As Integer)
         Dim j As Integer
-        Dim sqlStr As New StringBuilder
-        Dim sql As String
+        Dim htmlStr As New StringBuilder
+        Dim htmlCell As String
         Dim dt As DataTable
         Dim txtBoxName As String
 
@@ -119,30 +119,30 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
                 dt.Rows(j).Item("ValueDesign_TerminalID") = ""
             End If
 
-            sqlStr.Append("<tr>")
+            htmlStr.Append("<tr>")
 
             ' Create Column Computer ID
-            sql = "<td class=""text"" align=""center"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ComputerID"))) & "</td>"
-            sqlStr.Append(sql)
+            htmlCell = "<td class=""text"" align=""center"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ComputerID"))) & "</td>"
+            htmlStr.Append(htmlCell)
 
             ' Create Column ProductLevel Name
-            sql = "<td class=""text"" align=""left"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ProductLevelCode"))) & " : " & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ProductLevelName"))) & "</td>"
-            sqlStr.Append(sql)
+            htmlCell = "<td class=""text"" align=""left"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ProductLevelCode"))) & " : " & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ProductLevelName"))) & "</td>"
+            htmlStr.Append(htmlCell)
 
             ' Create Column Computer Name
-            sql = "<td class=""text"" align=""left"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ComputerName"))) & "</td>"
-            sqlStr.Append(sql)
+            htmlCell = "<td class=""text"" align=""left"">" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ComputerName"))) & "</td>"
+            htmlStr.Append(htmlCell)
 
             ' Create Column ValueDesign Terminalid
             txtBoxName = "txtComputerTerminal_" & dt.Rows(j).Item("ComputerID")
 
-            sql = "<td class=""text""><input type=""text"" name=""" & Server.HtmlEncode(txtBoxName) & """ value=""" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ValueDesign_TerminalID"))) & """></td>"
-            sqlStr.Append(sql)
+            htmlCell = "<td class=""text""><input type=""text"" name=""" & Server.HtmlEncode(txtBoxName) & """ value=""" & Server.HtmlEncode(Convert.ToString(dt.Rows(j).Item("ValueDesign_TerminalID"))) & """></td>"
+            htmlStr.Append(htmlCell)
 
-            sqlStr.Append("</tr>")
+            htmlStr.Append("</tr>")
         Next j
 
-        dvComputerSetting.InnerHtml = sqlStr.ToString
+        dvComputerSetting.InnerHtml = htmlStr.ToString
 
         If dt.Rows.Count = 0 Then
             cmdSubmit.Enabled = False
