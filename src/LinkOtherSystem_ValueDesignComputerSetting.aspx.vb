@@ -22,7 +22,7 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
         If (User.Identity.IsAuthenticated And Session("LinkToValueDesignSetting")) Or System.Configuration.ConfigurationManager.AppSettings("ForTestData") = "1" Then
             Try
                 objCnn = dbUtil.EstablishConnection
-                Call SetLangaugeDataTable()
+                Call SetLanguageDataTable()
                 If Not Me.Page.IsPostBack Then
                     Call SetTextInLabel()
                     dvUpdateText.InnerHtml = ""
@@ -45,16 +45,16 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
         objCnn.Close()
     End Sub
 
-    Private Sub SetLangaugeDataTable()
+    Private Sub SetLanguageDataTable()
         Dim fPath As String
         Dim fName As String
-        Dim strMessageCode As Integer
+        Dim intMessageCode As Integer
         Dim strSection As String
 
         fPath = Request.PhysicalApplicationPath()
         fName = "Language09.xml"
 
-        strMessageCode = 9009          ' หมายถึง text จะให้ระบบไปดึง Label (Caption) จาก Language file มาใส่ให้อัตโนมัติ 
+        intMessageCode = 9009          ' หมายถึง text จะให้ระบบไปดึง Label (Caption) จาก Language file มาใส่ให้อัตโนมัติ 
 
         If (Session("LangID") Is Nothing) Then
             Session("LangID") = 1
@@ -63,7 +63,7 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
         strSection = "lang" & Session("LangID").ToString
 
         ' 1.1) Load Language File for Report (Label Caption)
-        dtLangData = GetLanguageDataTable(fPath, fName, strMessageCode, 1)
+        dtLangData = GetLanguageDataTable(fPath, fName, intMessageCode, 1)
 
     End Sub
 
