@@ -29,10 +29,8 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
                     dvErrorMsg.InnerHtml = ""
                     Call LoadShopIntoCombo()
 
-                    Dim shopID As Integer
-                    shopID = 0
                     ' 1.1) load computer setting ตามค่า Shop ID ที่ระบุ
-                    Call LoadShopValueDesignTerminalID(shopID)
+                    Call LoadShopValueDesignTerminalID(0)
                 End If
 
             Catch ex As Exception
@@ -49,7 +47,6 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
         Dim fPath As String
         Dim fName As String
         Dim intMessageCode As Integer
-        Dim strSection As String
 
         fPath = Request.PhysicalApplicationPath()
         fName = "Language09.xml"
@@ -60,17 +57,13 @@ Partial Class LinkOtherSystem_ListValueDesignComputerSetting
             Session("LangID") = 1
         End If
 
-        strSection = "lang" & Session("LangID").ToString
-
         ' 1.1) Load Language File for Report (Label Caption)
         dtLangData = GetLanguageDataTable(fPath, fName, intMessageCode, 1)
 
     End Sub
 
     Private Sub SetTextInLabel()
-        Dim intMessageCode As Integer
-        intMessageCode = 1
-        lblHeader.Text = GetLanguageText(dtLangData, intMessageCode, strLangColumnName, "Link To Value Design Terminal Setting")
+        lblHeader.Text = GetLanguageText(dtLangData, 1, strLangColumnName, "Link To Value Design Terminal Setting")
         lblComputerID.Text = GetLanguageText(dtLangData, 5, strLangColumnName, "ID")
         lblShopName.Text = GetLanguageText(dtLangData, 2, strLangColumnName, "Shop Name")
         lblComputerName.Text = GetLanguageText(dtLangData, 7, strLangColumnName, "Computer Name")
